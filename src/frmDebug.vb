@@ -33,8 +33,8 @@ Public Class frmDebug
     Private lvSent_incrementMarshaler As dlvSent_increment = AddressOf setlvSent_increment
 #End Region
 
-    Shared ascii As Text.Encoding = Text.Encoding.ASCII
-    Shared utf8 As Text.Encoding = Text.Encoding.UTF8
+    Shared ascii As System.Text.Encoding = System.Text.Encoding.ASCII
+    Shared utf8 As System.Text.Encoding = System.Text.Encoding.UTF8
     Private Sub settxtDebug_add(ByVal receiveData() As Byte)
         ' Invoke is synchronous, and Exit Sub stops this thread from touching the control after
         ' the UI thread has done the work.
@@ -108,6 +108,16 @@ Public Class frmDebug
         lvSent.SelectedIndex += 1
     End Sub
 
+    ''' <summary>
+    ''' Closing with the X only hides the window, so the Debug button shows it again with its lists.
+    ''' </summary>
+    Private Sub frmDebug_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
+    End Sub
+
     Private Sub frmDebug_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The packet handlers add to these queues, so they must not be called before the form has
         ' loaded.
@@ -165,8 +175,7 @@ Public Class frmDebug
 
     Private Sub lvRecieved_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvRecieved.SelectedIndexChanged
         If lvRecieved.SelectedIndex > -1 Then
-            ' The list position is used directly as the queue index, so list items must stay in
-            ' queue order.
+            ' The list position is the entry's age order, which getElement takes.
             Dim data As uDispalyData = _uRecievedQueue.getElement(lvRecieved.SelectedIndex)
             populateFormFields(data)
 
@@ -193,7 +202,7 @@ Public Class frmDebug
 
         ' A packet without a session ID leaves the previous value in the box.
         If Not dispalyData.packet.bSessionID Is Nothing Then
-            txtHeaderSessionID.Text = dispalyData.packet.bSessionID.ToString()
+            txtHeaderSessionID.Text = BitConverter.ToString(dispalyData.packet.bSessionID)
         End If
 
         'update the payload info

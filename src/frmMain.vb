@@ -121,6 +121,20 @@ Public Class frmMain
         End If
         Return True
     End Function
+    Private Sub btnLogin_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Not validateFields() Then Exit Sub
+        Me._YUser = New YCC_YMSG_Functions.modUser
+        AddHandler Me._YUser.ErrorMessage, AddressOf yUser_ErrorMessage
+        AddHandler Me._YUser.StatusMessage, AddressOf yUser_StatusMessage
+        AddHandler Me._YUser.LoginFail, AddressOf yUser_LoginFail
+        AddHandler Me._YUser.NewMail, AddressOf yUser_NewMail
+        AddHandler Me._YUser.MessageRecieve, AddressOf yUser_MessageRecieve
+        AddHandler Me._YUser.NotifyRecieve, AddressOf yUser_NotifyRecieve
+        AddHandler Me._YUser.BuddyListUpdate, AddressOf yUser_BuddyListUpdate
+        AddHandler Me._YUser.PacketRecieved, AddressOf Me.debug.modUser_PacketRecieved
+        AddHandler Me._YUser.PacketSent, AddressOf Me.debug.modUser_PacketSent
+        Me._YUser.Login(Me.txtYServer.Text, Me.txtYServerPort.Text, Me.txtUsername.Text, Me.txtPassword.Text, Me.cbProtocolVersion.Text, Me.cbLoginInvisible.Checked)
+    End Sub
 #Region "Ymsg Events"
     Private Sub yUser_ErrorMessage(ByVal strError As String)
         MessageBox.Show(strError)

@@ -48,10 +48,12 @@ Public Class modDisplayDataQueue
 	End Function
 
 	''' <summary>
-	''' Takes a raw slot index, not an age order.
+	''' Takes the position in age order, oldest first, as the lists show the filled entries.
 	''' </summary>
 	Public Function getElement(ByVal iIndex As Integer) As uDispalyData
-		Return _uQueue(iIndex)
+		' Until the buffer wraps the oldest entry is in slot 0; after that, in the next write slot.
+		If _uQueue(_iCurrentPosition).strSummery Is Nothing Then Return _uQueue(iIndex)
+		Return _uQueue((_iCurrentPosition + iIndex) Mod _iQueueSize)
 	End Function
 
 End Class

@@ -96,6 +96,7 @@ Public Class frmMain
         Me.ssMain_textMarshaler.Invoke("YCC Trainer Ready")
     End Sub
     Private Sub btnDisconnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDisconnect.Click
+        If Me._YUser Is Nothing Then Exit Sub
         Me._YUser.Disconnect()
         Me.tvBuddyList_RemoveAllMarshaler.Invoke()
     End Sub
@@ -182,7 +183,7 @@ Public Class frmMain
     End Function
     Private Function userIMExists(ByVal strKey As String) As Boolean
         For Each IMForm As frmIM In Me._cIM
-            If IMForm.strUsername = strKey Then
+            If String.Compare(IMForm.strUsername, strKey, True) = 0 Then
                 Return True
             End If
         Next
@@ -242,7 +243,7 @@ Public Class frmMain
                 Me.tvBuddyList_ExpandAllMarshaler.Invoke()
             End If
         Catch ex As Exception
-            MessageBox.Show("yUser_BuddyListUpdate")
+            MessageBox.Show("yUser_BuddyListUpdate: " & ex.Message)
         End Try
     End Sub
     Private Function groupExists(ByVal strGroup As String) As Boolean
@@ -292,6 +293,8 @@ Public Class frmMain
     End Structure
     Private Sub tvBuddyList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvBuddyList.DoubleClick
         Dim node As System.Windows.Forms.TreeNode = tvBuddyList.SelectedNode()
+        ' Group nodes are top-level; only a buddy under a group opens a window.
+        If node Is Nothing OrElse node.Parent Is Nothing Then Exit Sub
         ' TreeNode.ToString gives "TreeNode: " plus the text, so "TreeNode: alice" splits into
         ' {"TreeNode:", "alice"} and index 1 is the name. Text containing spaces yields only its
         ' first word.
@@ -305,6 +308,7 @@ Public Class frmMain
     End Sub
     Private Sub btnIM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnIM.Click
         If Me.txtIMUsername.Text <> "" Then
+            If Me._YUser Is Nothing Then Exit Sub
             Dim IMWindow As frmIM
             IMWindow = createIMWindow(Me.txtIMUsername.Text)
         Else
@@ -314,6 +318,7 @@ Public Class frmMain
 
     Private Sub btnBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowser.Click
         If Me.txtBrowserUsername.Text <> "" Then
+            If Me._YUser Is Nothing Then Exit Sub
             Me._YUser.openBrowserMessage(Me.txtBrowserUsername.Text)
         Else
             MessageBox.Show("You must enter a username")
@@ -322,6 +327,7 @@ Public Class frmMain
 
     Private Sub btnMessage12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMessage12.Click
         If Me.txtMessage12.Text <> "" Then
+            If Me._YUser Is Nothing Then Exit Sub
             ' Sends the fixed text "Hello" through the alternate send path.
             Dim message As New YCC_YMSG_Functions.modUser.uMessage
             message.strTo = Me.txtMessage12.Text

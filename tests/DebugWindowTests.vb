@@ -14,10 +14,14 @@ Public Class DebugWindowTests
 		Dim debug As New YCC_Trainer.frmDebug
 		debug.Show()
 		Try
+			Dim listed As YCC_Trainer.frmDebug.uDispalyData() = Nothing
+			AddHandler Field(Of YCC_Trainer.DisplayDataQueue.modDisplayDataQueue)(debug, "_uSentQueue").queueChanged, Sub(q) listed = q
 			For i As Integer = 1 To 30
 				Feed(debug, i, "14", "m" & i)
 			Next
 			Assert.Equal(25, debug.lvSent.Items.Count)
+			Assert.Equal(25, listed.Length)
+			Assert.Equal(30, listed(24).packet.yVersion)
 			For Each index As Integer In {0, 10, 24}
 				debug.lvSent.SelectedIndex = index
 				Assert.Equal((index + 6).ToString(), debug.txtHeaderVersion.Text)

@@ -5,7 +5,7 @@ Imports YCC_Trainer.YCC_YMSG_Functions
 ''' <summary>The jobs of the program, driven through its forms against the stand-in server.</summary>
 Public Class JobTests
 	<Fact>
-	Public Sub Start_OpensMainAndDebugWindowsReady()
+	Public Sub Start_OpensMainAndDebugWindowsReady_AndButtonsBeforeLoginDoNothing()
 		Dim server = StartServer()
 		Dim form As New YCC_Trainer.frmMain
 		form.Show()
@@ -14,6 +14,14 @@ Public Class JobTests
 			Assert.True(DebugOf(form).Visible)
 			Assert.Equal("Debuging", DebugOf(form).Text)
 			Assert.Equal("YCC Trainer Ready", form.tsslStatus.Text)
+			' Before any login these buttons do nothing.
+			form.txtIMUsername.Text = "bob"
+			form.txtBrowserUsername.Text = "bob"
+			form.txtMessage12.Text = "bob"
+			For Each button As Button In {form.btnDisconnect, form.btnIM, form.btnBrowser, form.btnMessage12}
+				button.PerformClick()
+			Next
+			Assert.Equal(0, Field(Of Microsoft.VisualBasic.Collection)(form, "_cIM").Count)
 		Finally
 			Shutdown(server, form)
 		End Try
@@ -76,6 +84,7 @@ Public Class JobTests
 			Dim toBob = IMWindow(alice, "bob")
 			Assert.Equal("bob", toBob.Text)
 			alice.btnIM.PerformClick()
+			Assert.Same(toBob, alice.createIMWindow("Bob"))
 			Assert.Equal(1, Field(Of Microsoft.VisualBasic.Collection)(alice, "_cIM").Count)
 
 			' bob has no window yet: the typing notice reaches him and is dropped.
@@ -104,12 +113,12 @@ Public Class JobTests
 	End Sub
 
 	<Fact>
-	Public Sub DoubleClickOnBuddy_OpensItsWindowOnce()
+	Public Sub DoubleClickOnBuddy_OpensItsWindowOnce_AndOnAGroupOrNothingOpensNone()
 		Dim server = StartServer()
 		Dim alice = Login(server.Port, "alice")
 		Try
-			alice.tvBuddyList.SelectedNode = BuddyNode(alice, "Work", "dave")
-			For i As Integer = 1 To 2
+			For Each node As TreeNode In {Nothing, alice.tvBuddyList.Nodes(1), BuddyNode(alice, "Work", "dave"), BuddyNode(alice, "Work", "dave")}
+				alice.tvBuddyList.SelectedNode = node
 				GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(alice.tvBuddyList, {EventArgs.Empty})
 			Next
 			Assert.Equal("dave", IMWindow(alice, "dave").Text)

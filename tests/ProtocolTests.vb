@@ -63,6 +63,23 @@ Public Class ProtocolTests
 		End Try
 	End Sub
 
+	<Fact>
+	Public Sub SendAfterDisconnect_RaisesErrorMessageInsteadOfThrowing()
+		Dim server = StartServer()
+		Try
+			Dim user As New modUser
+			Dim errorText As String = Nothing
+			AddHandler user.ErrorMessage, Sub(e) errorText = e
+			user.Login("localhost", server.Port, "bob", "bobpw", 15, False)
+			WaitFor(Function() user._CurrentUserData.uBuddyList IsNot Nothing, "bob's list")
+			user.Disconnect()
+			user.ySendMessage(New modUser.uMessage With {.strTo = "alice", .strMessage = "hi"})
+			Assert.NotNull(errorText)
+		Finally
+			server.Stop()
+		End Try
+	End Sub
+
 	''' <summary>A packet split over two reads, then two packets in one read, from a raw socket.</summary>
 	<Fact>
 	Public Sub Reader_JoinsSplitPacketAndSeparatesJoinedOnes()

@@ -31,7 +31,7 @@ Public Class modDisplayDataQueue
 
 	Public Function list() As uDispalyData()
 		'Return the list with the freshest at the end of the array
-		Dim uList(_iQueueSize) As uDispalyData
+		Dim uList(_iQueueSize - 1) As uDispalyData
 		' Starting at the next write slot reads the oldest entry first; until the buffer wraps,
 		' unfilled slots come first.
 		Dim iWorkingPosition As Integer = _iCurrentPosition

@@ -153,11 +153,20 @@ Public Class modUser
 		Next
 	End Sub
 
+	''' <summary>
+	''' A send with no open connection (before it opens, after Disconnect or a drop) raises
+	''' ErrorMessage instead of throwing into the window that sent it.
+	''' </summary>
 	Private Sub sendPacket(ByVal packet As modYFunctions.uPacket)
 		Dim data As Byte() = modYFunctions.packetToBytes(packet)
-		SyncLock Me
-			_stream.Write(data, 0, data.Length)
-		End SyncLock
+		Try
+			SyncLock Me
+				_stream.Write(data, 0, data.Length)
+			End SyncLock
+		Catch ex As Exception
+			RaiseEvent ErrorMessage(ex.Message)
+			Exit Sub
+		End Try
 		RaiseEvent PacketSent(packet, data)
 	End Sub
 

@@ -32,14 +32,14 @@ Public Class frmIM
         wbRecieve.DocumentText = wbRecieve.DocumentText & "<font color=" & """" & "#0000FF" & """" & ">" & System.Net.WebUtility.HtmlEncode(message.strFrom) & ": </font>" & System.Net.WebUtility.HtmlEncode(message.strMessage) & "<br>"
 
         ' An arrived message ends the contact's typing, so the notice is cleared.
-        ssMain.Items(0).Text = ""
+        tsStatus.Text = ""
     End Sub
 
     Public Sub recieveNotify(ByVal notify As YCC_YMSG_Functions.modUser.uNotifyMessage)
         If notify.bTyping = True Then
-            ssMain.Items(0).Text = notify.strFrom & " is typing a message"
+            tsStatus.Text = notify.strFrom & " is typing a message"
         Else
-            ssMain.Items(0).Text = ""
+            tsStatus.Text = ""
         End If
     End Sub
 
@@ -56,7 +56,7 @@ Public Class frmIM
         ' stop-typing notice goes out. Resetting the flag first would send a new typing notice
         ' instead.
         rtSend.Text = ""
-        ssMain.Items(0).Text = ""
+        tsStatus.Text = ""
         _bNotifyActive = False
     End Sub
 

@@ -84,8 +84,7 @@ Public Class frmMain
             Dim d As New dssMain_text(AddressOf setssMain_text)
             Me.Invoke(d, New Object() {(strText)})
         Else
-            ' Items(0) is tsslStatus, the first item added to the status strip.
-            Me.ssMain.Items.Item(0).Text = strText
+            Me.tsslStatus.Text = strText
         End If
     End Sub
 #End Region

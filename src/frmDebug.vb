@@ -235,7 +235,7 @@ Public Class frmDebug
             strByteData &= String.Format("{0:x2}", data(i)) & " "
             strASCIIData &= ByteToString(data(i)) & " "
             If (i + 1) Mod 8 = 0 Then
-                If (i + 1) Mod 16 = 0 Then
+                If (i + 1) Mod _iRawDataDisplayWidth = 0 Then
                     strByteData &= vbCrLf
                     strASCIIData &= vbCrLf
                 Else
@@ -253,8 +253,7 @@ Public Class frmDebug
             Return "."
         Else
             Dim chars() As Byte = {bByte}
-            Dim b As String = New String(System.Text.Encoding.ASCII.GetChars(chars))
-            Return b
+            Return New String(ascii.GetChars(chars))
         End If
     End Function
     ''' <summary>

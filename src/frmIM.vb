@@ -44,8 +44,7 @@ Public Class frmIM
     End Sub
 
     Sub processMessage()
-        Dim message As YCC_YMSG_Functions.modUser.uMessage
-        message = New YCC_YMSG_Functions.modUser.uMessage
+        Dim message As New YCC_YMSG_Functions.modUser.uMessage
         message.strTo = _strUsername
         message.strMessage = rtSend.Text
 
@@ -68,8 +67,7 @@ Public Class frmIM
         ' Only the first change after a reset sends a typing notice. Later keystrokes send nothing
         ' until the box is emptied.
         If Not _bNotifyActive Then
-            Dim notify As YCC_YMSG_Functions.modUser.uNotifyMessage
-            notify = New YCC_YMSG_Functions.modUser.uNotifyMessage
+            Dim notify As New YCC_YMSG_Functions.modUser.uNotifyMessage
             notify.strTo = _strUsername
             notify.strMessage = "TYPING"
             notify.bTyping = True
@@ -77,8 +75,7 @@ Public Class frmIM
             _bNotifyActive = True
         Else
             If rtSend.Text = "" Then
-                Dim notify As YCC_YMSG_Functions.modUser.uNotifyMessage
-                notify = New YCC_YMSG_Functions.modUser.uNotifyMessage
+                Dim notify As New YCC_YMSG_Functions.modUser.uNotifyMessage
                 notify.strTo = _strUsername
                 notify.strMessage = "TYPING"
                 notify.bTyping = False

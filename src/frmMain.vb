@@ -82,7 +82,7 @@ Public Class frmMain
     Private Sub setssMain_text(ByVal strText As String)
         If Me.ssMain.InvokeRequired Then
             Dim d As New dssMain_text(AddressOf setssMain_text)
-            Me.Invoke(d, New Object() {(strText)})
+            Me.Invoke(d, New Object() {strText})
         Else
             Me.tsslStatus.Text = strText
         End If
@@ -308,8 +308,7 @@ Public Class frmMain
     Private Sub btnIM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnIM.Click
         If Me.txtIMUsername.Text <> "" Then
             If Me._YUser Is Nothing Then Exit Sub
-            Dim IMWindow As frmIM
-            IMWindow = createIMWindow(Me.txtIMUsername.Text)
+            createIMWindow(Me.txtIMUsername.Text)
         Else
             MessageBox.Show("You must enter a username")
         End If

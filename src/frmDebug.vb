@@ -20,9 +20,9 @@ Public Class frmDebug
 
 #Region "Multi-Threader Variables"
     Delegate Sub dtxtRawByteData_add(ByVal receiveData As Byte())
-    Private txtRawByteData_addMarshaler As dtxtRawByteData_add = AddressOf settxtDebug_add
+    Private txtRawByteData_addMarshaler As dtxtRawByteData_add = AddressOf settxtRawByteData_add
     Delegate Sub dtxtRawByteData_addString(ByVal strData As String)
-    Private txtRawByteData_addStringMarshaler As dtxtRawByteData_addString = AddressOf settxtDebug_addString
+    Private txtRawByteData_addStringMarshaler As dtxtRawByteData_addString = AddressOf settxtRawByteData_addString
     Delegate Sub dlvRecieved_Update(ByVal uQueue As uDispalyData())
     Private lvRecieved_UpdateMarshaler As dlvRecieved_Update = AddressOf setlvRecieved_Update
     Delegate Sub dlvRecieved_increment()
@@ -35,11 +35,11 @@ Public Class frmDebug
 
     Shared ascii As System.Text.Encoding = System.Text.Encoding.ASCII
     Shared utf8 As System.Text.Encoding = System.Text.Encoding.UTF8
-    Private Sub settxtDebug_add(ByVal receiveData() As Byte)
+    Private Sub settxtRawByteData_add(ByVal receiveData() As Byte)
         ' Invoke is synchronous, and Exit Sub stops this thread from touching the control after
         ' the UI thread has done the work.
         If txtRawByteData.InvokeRequired Then
-            Dim d As New dtxtRawByteData_add(AddressOf settxtDebug_add)
+            Dim d As New dtxtRawByteData_add(AddressOf settxtRawByteData_add)
             Me.Invoke(d, New Object() {receiveData})
             Exit Sub
         End If
@@ -49,9 +49,9 @@ Public Class frmDebug
         txtRawByteData.Text &= vbCrLf
     End Sub
 
-    Private Sub settxtDebug_addString(ByVal strData As String)
+    Private Sub settxtRawByteData_addString(ByVal strData As String)
         If txtRawByteData.InvokeRequired Then
-            Dim d As New dtxtRawByteData_addString(AddressOf settxtDebug_addString)
+            Dim d As New dtxtRawByteData_addString(AddressOf settxtRawByteData_addString)
             Me.Invoke(d, New Object() {strData})
             Exit Sub
         End If
